@@ -26,7 +26,7 @@ Public Class LogWriter
     End Property
     Public Function WriteLog(text As String, Optional Level As Lv = Lv.Debug)
         WriteLog = text
-        If Level < LogLevel Then
+        If Level <= LogLevel Then
             Try
                 Dim str As String = String.Format("{0} {1} {2}", Now.ToString("yyyy/MM/dd HH:mm:ss"), levelName(Level), text)
                 My.Application.Log.DefaultFileLogWriter.WriteLine(str)
