@@ -4,7 +4,7 @@ Module StartModule
     Sub Main()
 
         Dim args() As String = System.Environment.GetCommandLineArgs()
-        Log.WriteLog("argc:" + CStr(args.Count) + "/argv:" + args.ToString, LogWriter.Lv.Infomation)
+        Log.WriteLog("argc:" + CStr(args.Count) + "/argv:" + String.Join(" ", args), LogWriter.Lv.Infomation)
         Dim src_full_path_file As String
         Dim setImei As String()
         Dim stringImei As String()
@@ -18,9 +18,9 @@ Module StartModule
             src_full_path_file = args.GetValue(1)
             SpiltArray = src_full_path_file.Split("\")
             setImei = SpiltArray(SpiltArray.Count - 1).Split(".")
-            If setImei(1).StartsWith("safe") = True Then
+            If setImei.Count >= 2 AndAlso setImei(setImei.Count - 1).StartsWith("safe") = True Then
                 stringImei = SpiltArray(SpiltArray.Count - 1).Split(".")
-                Dim strNewFileName = SetDirectory + "\" + stringImei(0) + "." + stringImei(1).Substring(4)
+                Dim strNewFileName = SetDirectory + "\" + String.Join(".", stringImei, 0, stringImei.Count - 1) + "." + stringImei(stringImei.Count - 1).Substring(4)
                 If (MoveDirectory(src_full_path_file, strNewFileName, SetDirectory) <> True) Then
                     MsgBox("ファイルの移動に失敗しました、ダウンロードファイルが開いていないか確認してください.")
                 Else

@@ -34,6 +34,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub NameWithSeveralDotsKeepsAllItsPartsAndNoDotIsRefused()
+        Dim run As New ChildRun()
+        run.WriteIni("[APP]", "SAVE_FOLDER=" & Windows(run.WorkFolder) & "\out", "[Log]", "LEVEL=4")
+        File.WriteAllText(Path.Combine(run.WorkFolder, "my.report.safexlsx"), "x")
+        run.Start("my.report.safexlsx")
+        Assert.True(run.DismissUntilExit())
+        Assert.True(File.Exists(Path.Combine(run.WorkFolder, "out/my.report.xlsx")))
+        Dim bare As New ChildRun()
+        bare.WriteIni("[APP]", "SAVE_FOLDER=" & Windows(bare.WorkFolder) & "\out", "[Log]", "LEVEL=4")
+        File.WriteAllText(Path.Combine(bare.WorkFolder, "report"), "x")
+        bare.Start("report")
+        Assert.True(bare.DismissUntilExit())
+        Assert.True(File.Exists(Path.Combine(bare.WorkFolder, "report")))
+        Assert.Contains("DBG 拡張子が違います", bare.Log)
+    End Sub
+
+    <Fact>
     Public Sub InformationLevelWritesNoDebugLines()
         Dim run As New ChildRun()
         run.WriteIni("[APP]", "SAVE_FOLDER=" & Windows(run.WorkFolder) & "\out", "[Log]", "LEVEL=1")
