@@ -6,9 +6,8 @@ Module StartModule
         Dim args() As String = System.Environment.GetCommandLineArgs()
         Log.WriteLog("argc:" + CStr(args.Count) + "/argv:" + String.Join(" ", args), LogWriter.Lv.Infomation)
         Dim src_full_path_file As String
-        Dim setImei As String()
-        Dim stringImei As String()
-        Dim SpiltArray As String()
+        Dim file_name_parts As String()
+        Dim path_parts As String()
         Dim SetDirectory As String = ""
 
 
@@ -16,11 +15,10 @@ Module StartModule
 
         If args.Count >= 2 Then
             src_full_path_file = args.GetValue(1)
-            SpiltArray = src_full_path_file.Split("\")
-            setImei = SpiltArray(SpiltArray.Count - 1).Split(".")
-            If setImei.Count >= 2 AndAlso setImei(setImei.Count - 1).StartsWith("safe") = True Then
-                stringImei = SpiltArray(SpiltArray.Count - 1).Split(".")
-                Dim strNewFileName = SetDirectory + "\" + String.Join(".", stringImei, 0, stringImei.Count - 1) + "." + stringImei(stringImei.Count - 1).Substring(4)
+            path_parts = src_full_path_file.Split("\")
+            file_name_parts = path_parts(path_parts.Count - 1).Split(".")
+            If file_name_parts.Count >= 2 AndAlso file_name_parts(file_name_parts.Count - 1).StartsWith("safe") = True Then
+                Dim strNewFileName = SetDirectory + "\" + String.Join(".", file_name_parts, 0, file_name_parts.Count - 1) + "." + file_name_parts(file_name_parts.Count - 1).Substring(4)
                 If (MoveDirectory(src_full_path_file, strNewFileName, SetDirectory) <> True) Then
                     MsgBox("ファイルの移動に失敗しました、ダウンロードファイルが開いていないか確認してください.")
                 Else
@@ -45,7 +43,6 @@ Module StartModule
 
     Private Function MoveDirectory(ByVal FullPathFileName As String, ByVal NewNameFileName As String, ByVal SetDirectory As String) As Boolean
         Dim ret As Boolean = False
-        Dim file_name As String() = FullPathFileName.Split("\")
         Dim folder_name As String() = SetDirectory.Split("\")
         Dim save_dstpath As String
         save_dstpath = ""
