@@ -10,32 +10,25 @@ Public Class SettingRecorder
             Return setting_file_name
         End Get
     End Property
-    Public Function GetInt(section As String, key As String, defalut_value As Integer) As Integer
-        Dim full_file_name As String = ""
-        full_file_name = setting_file_name
-        Dim value As Integer = GetPrivateProfileInt(section, key, defalut_value, full_file_name)
-        Return value
+    Public Function GetInt(section As String, key As String, default_value As Integer) As Integer
+        Return GetPrivateProfileInt(section, key, default_value, setting_file_name)
     End Function
-    Public Function GetStr(section As String, key As String, defalut_value As String) As String
+    Public Function GetStr(section As String, key As String, default_value As String) As String
         Dim Value As String = StrDup(512, " ")
-        Dim lp As String = ""
-        lp = setting_file_name
-        GetPrivateProfileString(section, key, defalut_value, Value, Value.Length, lp)
+        GetPrivateProfileString(section, key, default_value, Value, Value.Length, setting_file_name)
         Return Value.Substring(0, Value.IndexOf(vbNullChar))
     End Function
 
-    Public Function GetDecimal(section As String, key As String, defalut_value As Decimal) As Decimal
+    Public Function GetDecimal(section As String, key As String, default_value As Decimal) As Decimal
         Dim ret As Decimal = 0
-        Dim flag As Boolean = Decimal.TryParse(GetStr(section, key, defalut_value.ToString), ret)
-        If flag = False Then ret = defalut_value
+        Dim flag As Boolean = Decimal.TryParse(GetStr(section, key, default_value.ToString), ret)
+        If flag = False Then ret = default_value
 
         Return ret
     End Function
 
     Public Sub WriteStr(section As String, key As String, value As String)
-        Dim lp As String = ""
-        lp = setting_file_name
-        Dim ret As Integer = WritePrivateProfileString(section, key, value, lp)
+        Dim ret As Integer = WritePrivateProfileString(section, key, value, setting_file_name)
         If ret = 0 Then
 
             Throw New ApplicationException()
