@@ -13,7 +13,7 @@ Public Class LogWriter
     Public Sub New()
         My.Application.Log.DefaultFileLogWriter.AutoFlush = True
         My.Application.Log.DefaultFileLogWriter.MaxFileSize = Val(setting_recorder.GetStr("Log", "MaxFileSize", "500000000"))
-        LogLevel = Val(setting_recorder.GetInt("Log", "LEVEL", Lv.Infomation))
+        LogLevel = setting_recorder.GetInt("Log", "LEVEL", Lv.Infomation)
         My.Application.Log.DefaultFileLogWriter.BaseFileName = "log"
         My.Application.Log.DefaultFileLogWriter.Location = Logging.LogFileLocation.ExecutableDirectory
         My.Application.Log.DefaultFileLogWriter.LogFileCreationSchedule = Logging.LogFileCreationScheduleOption.Daily
