@@ -27,7 +27,7 @@ Partial Class Setup
         Me.Label1 = New System.Windows.Forms.Label()
         Me.CobLog = New System.Windows.Forms.ComboBox()
         Me.Btnfolder = New System.Windows.Forms.Button()
-        Me.Bntset = New System.Windows.Forms.Button()
+        Me.Btnset = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
@@ -76,15 +76,15 @@ Partial Class Setup
         Me.Btnfolder.Text = "フォルダ"
         Me.Btnfolder.UseVisualStyleBackColor = True
         '
-        'Bntset
+        'Btnset
         '
-        Me.Bntset.BackColor = System.Drawing.Color.Cornsilk
-        Me.Bntset.Location = New System.Drawing.Point(358, 137)
-        Me.Bntset.Name = "Bntset"
-        Me.Bntset.Size = New System.Drawing.Size(83, 29)
-        Me.Bntset.TabIndex = 5
-        Me.Bntset.Text = "設定"
-        Me.Bntset.UseVisualStyleBackColor = False
+        Me.Btnset.BackColor = System.Drawing.Color.Cornsilk
+        Me.Btnset.Location = New System.Drawing.Point(358, 137)
+        Me.Btnset.Name = "Btnset"
+        Me.Btnset.Size = New System.Drawing.Size(83, 29)
+        Me.Btnset.TabIndex = 5
+        Me.Btnset.Text = "設定"
+        Me.Btnset.UseVisualStyleBackColor = False
         '
         'Button2
         '
@@ -102,7 +102,7 @@ Partial Class Setup
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(542, 171)
         Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Bntset)
+        Me.Controls.Add(Me.Btnset)
         Me.Controls.Add(Me.Btnfolder)
         Me.Controls.Add(Me.CobLog)
         Me.Controls.Add(Me.Label1)
@@ -121,6 +121,6 @@ Partial Class Setup
     Friend WithEvents Label1 As Label
     Friend WithEvents CobLog As System.Windows.Forms.ComboBox
     Friend WithEvents Btnfolder As Button
-    Friend WithEvents Bntset As Button
+    Friend WithEvents Btnset As Button
     Friend WithEvents Button2 As Button
 End Class

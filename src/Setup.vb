@@ -1,4 +1,4 @@
-' Setup_Load fills the folder box and log-level combo box from setting.ini, and Bntset_Click
+' Setup_Load fills the folder box and log-level combo box from setting.ini, and Btnset_Click
 ' writes the same two keys back. The set and cancel handlers both call End, which ends the whole
 ' application.
 Imports System.ComponentModel
@@ -29,7 +29,7 @@ Public Class Setup
         End If
     End Sub
 
-    Private Sub Bntset_Click(sender As Object, e As EventArgs) Handles Bntset.Click
+    Private Sub Btnset_Click(sender As Object, e As EventArgs) Handles Btnset.Click
         setting_recorder.WriteStr("APP", "SAVE_FOLDER", Me.Tbfolder.Text)
         ' The level is stored as a zero-based index rather than as text, so reordering the combo
         ' items changes what saved numbers mean.
